@@ -128,7 +128,7 @@ Module ModAsyncUDP
 
     ''' <summary>
     ''' Each two-character slice of aSendHex becomes one byte through DoRetValHex, and an odd
-    ''' trailing character is never read. "0A1F" gives 0x0A and 0x1F as the first two bytes.
+    ''' trailing character is never read. "0A1F" gives the two bytes 0x0A and 0x1F.
     ''' </summary>
     Public Sub KSPUDP_Send_BINHEX(ByVal aSendHex As String,
                                   ByVal sSendIP As String,
@@ -142,7 +142,7 @@ Module ModAsyncUDP
         Next
 
         'MbZ[WðoCgR[hÉÏ·
-        udpClient.Send(storeFileData1, storeFileData1.Length, sSendIP, intSendPort)
+        udpClient.Send(storeFileData1, intLen, sSendIP, intSendPort)
 
     End Sub
 

@@ -83,10 +83,12 @@ Module ModCommon
     ''' </summary>
     Public Sub DoLog1_DayOfMonth(ByVal sMsg As String)
         Dim sFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LOG1_" & Now.ToString("dd") & ".LOG")
-        Dim bolAppend As Boolean = File.Exists(sFile) AndAlso File.GetLastWriteTime(sFile).Date = Today
-        Using sw As New StreamWriter(sFile, bolAppend, Loc_encSjis)
-            sw.WriteLine(DoRetNowTime4LogEtc() & ":" & sMsg)
-        End Using
+        Dim sLine As String = DoRetNowTime4LogEtc() & ":" & sMsg & vbCrLf
+        If File.Exists(sFile) AndAlso File.GetLastWriteTime(sFile).Date = Today Then
+            File.AppendAllText(sFile, sLine)
+        Else
+            File.WriteAllText(sFile, sLine)
+        End If
     End Sub
 
 End Module

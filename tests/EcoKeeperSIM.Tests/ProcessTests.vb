@@ -1,0 +1,80 @@
+Imports System.IO
+
+''' <summary>The jobs that start the program with an argument, or end it, each in its own process.</summary>
+Public Class ProcessTests
+
+    <Fact>
+    Public Sub Job02_StartWithUdpSendsOverUdp()
+        Using u As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            Dim intPort As Integer = DirectCast(u.Client.LocalEndPoint, IPEndPoint).Port
+            Using c As New Child("UDP", "txtRemoteHost=127.0.0.1", "txtPortNo=" & intPort, "txtMessage=4142430D", "btnSend")
+                c.WaitFor("READY")
+                u.Client.ReceiveTimeout = 20000
+                Assert.Equal(New Byte() {&H41, &H42, &H43, &HD}, u.Receive(Nothing))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job03_CancelAtSignInClosesTheProgram()
+        Using c As New Child("TCP", "cancel")
+            Assert.True(c.Process.WaitForExit(20000))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job06_NoAnswerWithSimModeOff()
+        Dim intPort As Integer = FreePort()
+        Using c As New Child("TCP", "chkEcoKeeperSIMMode=0", "txtPortNo2=" & intPort, "btnRcvStart")
+            c.WaitFor("READY")
+            Using t As New TcpClient("127.0.0.1", intPort)
+                Dim bytOut() As Byte = Text.Encoding.ASCII.GetBytes("%01#RDD0010000109**" & vbCr)
+                t.GetStream().Write(bytOut, 0, bytOut.Length)
+                Assert.EndsWith("RCV[20][%01#RDD0010000109**\r]", c.WaitFor("L:"))
+                Thread.Sleep(500)
+                Assert.Equal(0, t.Available)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job09_UdpListenShowsEachDatagram()
+        Dim intPort As Integer = FreePort()
+        Using c As New Child("UDP", "txtPortNo2=" & intPort, "btnRcvStart")
+            c.WaitFor("READY")
+            Using u As New UdpClient()
+                u.Send({&H41, &H42, &HD}, 3, "127.0.0.1", intPort)
+                u.Send({&H43, &HD}, 2, "127.0.0.1", intPort)
+            End Using
+            Assert.EndsWith("RCV[3][AB\r]", c.WaitFor("L:"))
+            Assert.EndsWith("RCV[2][C\r]", c.WaitFor("L:"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job14_EndSavesHostAndPort()
+        Dim sPort As String = FreePort().ToString
+        Using c As New Child("TCP", "txtRemoteHost=127.0.0.1", "txtPortNo=" & sPort, "btnEnd")
+            Assert.True(c.Process.WaitForExit(20000))
+        End Using
+        Assert.Equal(sPort, GetSetting("UDPTOOL", "UDPNET", "Port"))
+        Assert.Equal("127.0.0.1", GetSetting("UDPTOOL", "UDPNET", "RemoteHost"))
+    End Sub
+
+    <Fact>
+    Public Sub Job15_ListLinesAndErrorsGoToTheLogs()
+        Dim busy As New TcpListener(IPAddress.Any, 0)
+        busy.Start()
+        Dim intPort As Integer = DirectCast(busy.LocalEndpoint, IPEndPoint).Port
+        Dim sErr As String
+        Using c As New Child("TCP", "txtPortNo2=" & intPort, "btnRcvStart")
+            sErr = c.WaitFor("L:")
+        End Using
+        busy.Stop()
+        sErr = sErr.Substring(sErr.IndexOf("ERR["))
+        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Assert.Contains("2:" & sErr, File.ReadAllText(Path.Combine(sDir, "LOG1_" & Now.ToString("dd") & ".LOG")))
+        Assert.Contains("frmMain:TCPListen_Open1:例外エラー:" & sErr.Substring(4, sErr.Length - 5), File.ReadAllText(Path.Combine(sDir, "ECOKEEPERSIM.LOG")))
+    End Sub
+
+End Class
