@@ -66,15 +66,19 @@ Public Class ProcessTests
         Dim busy As New TcpListener(IPAddress.Any, 0)
         busy.Start()
         Dim intPort As Integer = DirectCast(busy.LocalEndpoint, IPEndPoint).Port
+        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim sListLog As String = Path.Combine(sDir, "LOG1_" & Now.ToString("dd") & ".LOG")
+        Dim sErrorLog As String = Path.Combine(sDir, "ECOKEEPERSIM.LOG")
+        File.Delete(sListLog)
+        File.Delete(sErrorLog)
         Dim sErr As String
         Using c As New Child("TCP", "txtPortNo2=" & intPort, "btnRcvStart")
             sErr = c.WaitFor("L:")
         End Using
         busy.Stop()
         sErr = sErr.Substring(sErr.IndexOf("ERR["))
-        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-        Assert.Contains("2:" & sErr, File.ReadAllText(Path.Combine(sDir, "LOG1_" & Now.ToString("dd") & ".LOG")))
-        Assert.Contains("frmMain:TCPListen_Open1:例外エラー:" & sErr.Substring(4, sErr.Length - 5), File.ReadAllText(Path.Combine(sDir, "ECOKEEPERSIM.LOG")))
+        Assert.Contains("2:" & sErr, File.ReadAllText(sListLog))
+        Assert.Contains("frmMain:TCPListen_Open1:例外エラー:" & sErr.Substring(4, sErr.Length - 5), File.ReadAllText(sErrorLog))
     End Sub
 
 End Class
