@@ -150,6 +150,7 @@ Public Class JobTests
                      .Invoke(f.txtMessage, {New KeyPressEventArgs(ChrW(13))})
                  Assert.Equal("SENT:HELLO", f.lstClient.Items(f.lstClient.Items.Count - 1))
                  Using s As TcpClient = Accept(srv), rd As New IO.StreamReader(s.GetStream())
+                     s.ReceiveTimeout = 3000
                      Assert.Equal("HELLO", rd.ReadToEnd())
                  End Using
              End Sub)

@@ -48,7 +48,7 @@ Friend Module Ui
                              End Try
                              done.Set()
                          End Sub)
-            done.Wait()
+            If Not done.Wait(60000) Then Throw New TimeoutException("the forms' thread is still busy")
         End Using
         If err IsNot Nothing Then err.Throw()
     End Sub
