@@ -65,8 +65,11 @@ Module ModAsyncUDP
         End Try
 
         ' Re-arming here keeps the receive loop alive. Without it only the first datagram would
-        ' ever be read.
-        udpClientObj.BeginReceive(New AsyncCallback(AddressOf KSPUDP_RecvCallback), udpClientObj)
+        ' ever be read. A client closed by KSPUDP_Close meanwhile ends the loop here.
+        Try
+            udpClientObj.BeginReceive(New AsyncCallback(AddressOf KSPUDP_RecvCallback), udpClientObj)
+        Catch ex As ObjectDisposedException
+        End Try
     End Sub
 
     ''' <summary>
@@ -152,7 +155,9 @@ Module ModAsyncUDP
     Public Sub KSPUDP_Close()
         Try
             If Not (udpClient Is Nothing) Then udpClient.Close()
+            udpClient = Nothing
             If Not (udpClientRecv Is Nothing) Then udpClientRecv.Close()
+            udpClientRecv = Nothing
         Catch ex As Exception
         End Try
     End Sub

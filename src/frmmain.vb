@@ -219,11 +219,12 @@ Public Class frmMain
 
         ' Each Enter-key send opens its own connection, writes the text as UTF-8 and closes it
         ' again. It does not use Loc_objTcpClient.
-        Dim Client2 As New TcpClient(sSndHostAdr, iSndPortNo)
-        ClientNtwStream = Client2.GetStream()
+        Dim Client2 As New TcpClient
 
         sSndMsg = Trim(txtMessage.Text)
         Try
+            Client2.Connect(sSndHostAdr, iSndPortNo)
+            ClientNtwStream = Client2.GetStream()
             ' 文字列をUTF8形式のバイト配列へ変換
             Dim buffer2 As Byte() = System.Text.Encoding.UTF8.GetBytes(sSndMsg)
 
@@ -729,7 +730,9 @@ Public Class frmMain
             tmrTCPClient.Interval = 100
             tmrTCPClient.Enabled = True ' イベント有効化
         Catch ex As Exception
-            ' A failed connect leaves Loc_TCPClientOpenFlag at 0 and shows no message.
+            ' A failed connect closes the new client, leaves Loc_TCPClientOpenFlag at 0 and shows
+            ' no message.
+            Loc_objTcpClient?.Close()
             Exit Sub
         End Try
     End Sub

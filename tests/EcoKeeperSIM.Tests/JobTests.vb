@@ -144,10 +144,18 @@ Public Class JobTests
     Public Sub Job11_EnterSendsTheTextOverANewConnection()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
-                 Dim srv As TcpListener = ClientServer()
+                 Dim enter As Action = Sub() GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                                           .Invoke(f.txtMessage, {New KeyPressEventArgs(ChrW(13))})
                  f.txtMessage.Text = "HELLO"
-                 GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-                     .Invoke(f.txtMessage, {New KeyPressEventArgs(ChrW(13))})
+                 ' Nothing listens there: the failed connect shows in the list instead of ending the program.
+                 f.txtRemoteHost.Text = "127.0.0.1"
+                 f.txtPortNo.Text = FreePort().ToString
+                 Dim n As Integer = f.lstClient.Items.Count
+                 enter()
+                 Assert.Equal(n + 1, f.lstClient.Items.Count)
+                 Assert.NotEqual("SENT:HELLO", f.lstClient.Items(n))
+                 Dim srv As TcpListener = ClientServer()
+                 enter()
                  Assert.Equal("SENT:HELLO", f.lstClient.Items(f.lstClient.Items.Count - 1))
                  Using s As TcpClient = Accept(srv), rd As New IO.StreamReader(s.GetStream())
                      s.ReceiveTimeout = 3000
