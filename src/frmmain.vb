@@ -362,7 +362,11 @@ Public Class frmMain
             iSts = DoSendTCP1_Bin(sSndData)
         Else
             iPORT = Val(txtPortNo.Text.Trim)
-            KSPUDP_Send_BINHEX(sSndData, txtRemoteHost.Text, iPORT)
+            Try
+                KSPUDP_Send_BINHEX(sSndData, txtRemoteHost.Text, iPORT)
+            Catch ex As Exception
+                DoDispTextClient(ex.Message)
+            End Try
         End If
         btnSend.Enabled = True
     End Sub

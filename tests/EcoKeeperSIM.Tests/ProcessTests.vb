@@ -7,7 +7,8 @@ Public Class ProcessTests
     Public Sub Job02_StartWithUdpSendsOverUdp()
         Using u As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
             Dim intPort As Integer = DirectCast(u.Client.LocalEndPoint, IPEndPoint).Port
-            Using c As New Child("UDP", "txtRemoteHost=127.0.0.1", "txtPortNo=" & intPort, "txtMessage=4142430D", "btnSend")
+            ' A blank port fails first; the program goes on and the next send arrives.
+            Using c As New Child("UDP", "txtRemoteHost=127.0.0.1", "txtMessage=4142430D", "txtPortNo=", "btnSend", "txtPortNo=" & intPort, "btnSend")
                 c.WaitFor("READY")
                 u.Client.ReceiveTimeout = 20000
                 Assert.Equal(New Byte() {&H41, &H42, &H43, &HD}, u.Receive(Nothing))
