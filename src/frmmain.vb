@@ -342,10 +342,15 @@ Public Class frmMain
             TCPListen_Open1()
         Else
             ' tmrListen polls the received-data queue every 100 ms.
-            KSPUDP_RecvAsync(G_ListenPortNo1)
+            Try
+                KSPUDP_RecvAsync(G_ListenPortNo1)
 
-            tmrListen.Interval = 100
-            tmrListen.Start()
+                tmrListen.Interval = 100
+                tmrListen.Start()
+            Catch ex As Exception
+                Call KSPWrite_Logging(G_MyLOGLevelAlways, 2, "frmMain:KSPUDP_RecvAsync:例外エラー:" & ex.Message)
+                DoDispListen("ERR[" & ex.Message & "]")
+            End Try
         End If
         DoSetFocusFirstTime()
     End Sub

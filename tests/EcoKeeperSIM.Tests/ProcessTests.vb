@@ -40,6 +40,13 @@ Public Class ProcessTests
 
     <Fact>
     Public Sub Job09_UdpListenShowsEachDatagram()
+        ' A port another program holds shows its error and the program goes on.
+        Using busy As New UdpClient With {.ExclusiveAddressUse = True}
+            busy.Client.Bind(New IPEndPoint(IPAddress.Any, 0))
+            Using c As New Child("UDP", "txtPortNo2=" & DirectCast(busy.Client.LocalEndPoint, IPEndPoint).Port, "btnRcvStart")
+                Assert.Contains("ERR[", c.WaitFor("L:"))
+            End Using
+        End Using
         Dim intPort As Integer = FreePort()
         Using c As New Child("UDP", "txtPortNo2=" & intPort, "btnRcvStart")
             c.WaitFor("READY")
