@@ -28,8 +28,8 @@ Module ModAsyncUDP
     ''' UDP(ÒìMj
     ''' </summary>
     Public Sub KSPUDP_RecvAsync(ByVal intUDPRecvPort As Integer)
-        ' Reception starts only once. Later calls are ignored, even when they pass a different
-        ' port.
+        ' Reception starts only once until KSPUDP_Close. Later calls are ignored, even when they
+        ' pass a different port.
         If Not (udpClientRecv Is Nothing) Then Exit Sub
         ' UdpClientð LocalEndpoint {AnyIP:Port} ÆÁð±ÔB
         Dim localpoint As New System.Net.IPEndPoint(System.Net.IPAddress.Any, intUDPRecvPort)
