@@ -63,20 +63,20 @@ Module ModEcoKeeperSIM
     '''  100-350
     '''  201-35
     ''' </summary>
-    Public G_int1_1_OUT As Double = 0.0F
+    Public G_dbl1_1_OUT As Double = 0.0F
     'o¯uix~Ü¹ÌêPj
-    Public G_int1_2_INN As Double = 0.0F
+    Public G_dbl1_2_INN As Double = 0.0F
     'å
-    Public G_int1_3_EXT As Double = 0.0F
+    Public G_dbl1_3_EXT As Double = 0.0F
     ' ìŽÌ·
-    Public G_int1_4_HZT As Double = 0.0F
+    Public G_dbl1_4_HZT As Double = 0.0F
     'Â ¢ÍÛÏµ~Ü¹ÌêQj
-    Public G_int2_1_OUT As Double = 0.0F
+    Public G_dbl2_1_OUT As Double = 0.0F
     'Â ÌoÌû·
-    Public G_int2_2_INN As Double = 0.0F
+    Public G_dbl2_2_INN As Double = 0.0F
     'Â ¢åÝ·
-    Public G_int2_3_EXT As Double = 0.0F
-    Public G_int2_4_HZT As Double = 0.0F
+    Public G_dbl2_3_EXT As Double = 0.0F
+    Public G_dbl2_4_HZT As Double = 0.0F
 
 
     ''' <summary>
@@ -212,44 +212,44 @@ Module ModEcoKeeperSIM
     End Function
 
     ''' <summary>
-    ''' All readings come from the first two characters of KSPTime(). With "14": G_int1_1_OUT = 10 +
-    ''' 14 + 0.1 = 24.1, G_int2_1_OUT = 30 + 14 + 0.1 = 44.1, G_dblSEKISAN1 = 140.1, G_dblSHUNJI1 =
+    ''' All readings come from the first two characters of KSPTime(). With "14": G_dbl1_1_OUT = 10 +
+    ''' 14 + 0.1 = 24.1, G_dbl2_1_OUT = 30 + 14 + 0.1 = 44.1, G_dblSEKISAN1 = 140.1, G_dblSHUNJI1 =
     ''' 14.1, G_dblLOADON1 = 1402.1 and G_dblLOADOF1 = 1401.1. Set 2 ends in .2 instead.
     ''' </summary>
     Public Sub DoGenerateSIMData()
-        Dim dblSec As Double
+        Dim dblHour As Double
         Dim nExt1 As Integer
         Dim nExt2 As Integer
         Dim nExt3 As Integer
 
         Dim sToday As String = KSPToday2()
         Dim sHHNNSS As String = KSPTime()
-        dblSec = Val(sHHNNSS.Substring(0, 2))
+        dblHour = Val(sHHNNSS.Substring(0, 2))
 
         ' C_Protocol_Phase_WAITCR is used here only as the offset 10.
         nExt1 = C_Protocol_Phase_WAITCR
-        G_int1_1_OUT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.1
-        G_int1_2_INN = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.2
-        G_int1_3_EXT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.3
-        G_int1_4_HZT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.4
+        G_dbl1_1_OUT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.1
+        G_dbl1_2_INN = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.2
+        G_dbl1_3_EXT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.3
+        G_dbl1_4_HZT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.4
 
         nExt2 = 30
-        G_int2_1_OUT = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.1
-        G_int2_2_INN = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.2
-        G_int2_3_EXT = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.3
-        G_int2_4_HZT = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.4
+        G_dbl2_1_OUT = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.1
+        G_dbl2_2_INN = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.2
+        G_dbl2_3_EXT = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.3
+        G_dbl2_4_HZT = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.4
 
         nExt3 = 1
-        G_dblSEKISAN1 = dblSec * 10 + (CType(nExt3, Double) / 10)
-        G_dblSHUNJI1 = dblSec + CType(nExt3, Double) / 10
-        G_dblLOADON1 = dblSec * 100 + 2 + CType(nExt3, Double) / 10
-        G_dblLOADOF1 = dblSec * 100 + 1 + CType(nExt3, Double) / 10
+        G_dblSEKISAN1 = dblHour * 10 + (CType(nExt3, Double) / 10)
+        G_dblSHUNJI1 = dblHour + CType(nExt3, Double) / 10
+        G_dblLOADON1 = dblHour * 100 + 2 + CType(nExt3, Double) / 10
+        G_dblLOADOF1 = dblHour * 100 + 1 + CType(nExt3, Double) / 10
 
         nExt3 = 2
-        G_dblSEKISAN2 = dblSec * 10 + (CType(nExt3, Double) / 10)
-        G_dblSHUNJI2 = dblSec + CType(nExt3, Double) / 10
-        G_dblLOADON2 = dblSec * 100 + 2 + CType(nExt3, Double) / 10
-        G_dblLOADOF2 = dblSec * 100 + 1 + CType(nExt3, Double) / 10
+        G_dblSEKISAN2 = dblHour * 10 + (CType(nExt3, Double) / 10)
+        G_dblSHUNJI2 = dblHour + CType(nExt3, Double) / 10
+        G_dblLOADON2 = dblHour * 100 + 2 + CType(nExt3, Double) / 10
+        G_dblLOADOF2 = dblHour * 100 + 1 + CType(nExt3, Double) / 10
 
     End Sub
 
@@ -279,14 +279,14 @@ Module ModEcoKeeperSIM
         Dim dblVal8 As Double
         Dim dblVal9 As Double
         Dim dblVal10 As Double
-        dblVal3 = G_int1_1_OUT
-        dblVal4 = G_int1_2_INN
-        dblVal5 = G_int1_3_EXT
-        dblVal6 = G_int1_4_HZT
-        dblVal7 = G_int2_1_OUT
-        dblVal8 = G_int2_2_INN
-        dblVal9 = G_int2_3_EXT
-        dblVal10 = G_int2_4_HZT
+        dblVal3 = G_dbl1_1_OUT
+        dblVal4 = G_dbl1_2_INN
+        dblVal5 = G_dbl1_3_EXT
+        dblVal6 = G_dbl1_4_HZT
+        dblVal7 = G_dbl2_1_OUT
+        dblVal8 = G_dbl2_2_INN
+        dblVal9 = G_dbl2_3_EXT
+        dblVal10 = G_dbl2_4_HZT
         Dim blnValid As Boolean = frmMain.DoRetEcoKeeperVal(dblVal3, dblVal4, dblVal5, dblVal6, dblVal7, dblVal8, dblVal9, dblVal10)
         '100-350
         dblVal3 = dblVal3 * Loc_dblNrmlz
@@ -400,7 +400,7 @@ Module ModEcoKeeperSIM
     ''' <summary>
     ''' piPUSHj
     ''' </summary>
-    Private Function DoMakeEcoPowerMeterRESPDATA(ByVal intIEquiptNo As Integer, _
+    Private Function DoMakeEcoPowerMeterRESPDATA(ByVal intEquiptNo As Integer, _
                                                  ByVal intDataTypeNo As Integer) As String
         Dim i As Integer
         Dim sr As String = ""
@@ -413,7 +413,7 @@ Module ModEcoKeeperSIM
         Dim PLCReg2Add As Double
         Dim PLCReg3Add As Double
         Dim sBuf As String
-        Select Case intIEquiptNo
+        Select Case intEquiptNo
             Case 2
                 i = 2
             Case Else
@@ -426,7 +426,7 @@ Module ModEcoKeeperSIM
             DoGenerateSIMData()
         End If
         '«œfŠtˆ
-        If intIEquiptNo = 1 Then
+        If intEquiptNo = 1 Then
             ' Any unit number other than 1 reads the second meter's values.
             dblVal1 = G_dblSEKISAN1
             dblVal2 = G_dblSHUNJI1
@@ -546,19 +546,19 @@ Module ModEcoKeeperSIM
     End Function
 
     ' Geo\³ì·esÖÌÏ·
-    Public Function DoRetOmronData8(ByVal sDec As Double) As String
+    Public Function DoRetOmronData8(ByVal dblDec As Double) As String
         ' This returns the last eight hex digits of the value as a whole number, so 255 gives
         ' "000000FF".
-        Dim sHex As String = "00000000" & Hex(sDec)
+        Dim sHex As String = "00000000" & Hex(dblDec)
         Return Mid(sHex, sHex.Length - 8 + 1, 8)
     End Function
 
     ' h¯ÚxoÌÏ·
-    Public Function DoRetOmronData4(ByVal sDec As Double) As String
+    Public Function DoRetOmronData4(ByVal dblDec As Double) As String
         ' The decimal text is used, not hex, and only its last four characters are kept. 241 gives
         ' "0241", 12345 gives "2345" and 1.5 gives "01.5".
-        Dim sHex As String = "0000" & sDec.ToString
-        Return Mid(sHex, sHex.Length - 4 + 1, 4)
+        Dim sDec As String = "0000" & dblDec.ToString
+        Return Mid(sDec, sDec.Length - 4 + 1, 4)
     End Function
 
     Public Sub EcoKeeperPrj_PutData(ByVal strData As String)

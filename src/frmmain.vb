@@ -13,10 +13,10 @@ Public Class frmMain
     Dim Loc_FirstTime As Integer
     Dim Loc_SimMode As Boolean = True
     ''' <summary>
-    ''' Used as the number of 100 ms tmrAuto ticks per second of send interval.
+    ''' The number of 100 ms tmrAuto ticks in a second of send interval.
     ''' </summary>
-    Const C_MINRCVLEN As Integer = 10
-    Dim G_ListenPortNo1 As Integer
+    Const C_AUTOTICKS_PER_SEC As Integer = 10
+    Dim Loc_ListenPortNo1 As Integer
     Dim Loc_SystemCount As Integer
     Dim Loc_ClientInterval As Integer
     Const C_ME = "ECOKEEPERSIM"
@@ -26,7 +26,7 @@ Public Class frmMain
 
     '/*--------------------------------------------------------------------------------------------------*/
     Dim Loc_TcpListenerOpenFlag1 As Integer = 0
-    Dim Loc_TcpListenConnnectFlag1 As Integer = 0
+    Dim Loc_TcpListenConnectFlag1 As Integer = 0
     Dim Loc_objTcpListener1 As System.Net.Sockets.TcpListener = Nothing 'Listenするオブジェクト
     Dim Loc_objTcpListenClient1 As System.Net.Sockets.TcpClient = Nothing '接続されたサーバーのオブジェクト
     Dim Loc_objNetworkStream1 As System.Net.Sockets.NetworkStream = Nothing '接続されたサーバーのオブジェクト
@@ -163,7 +163,7 @@ Public Class frmMain
     End Function
 
     Public Sub DoDispVal()
-        DoDspEcoKeeperVal(G_int1_1_OUT, G_int1_2_INN, G_int1_3_EXT, G_int1_4_HZT, G_int2_1_OUT, G_int2_2_INN, G_int2_3_EXT, G_int2_4_HZT)
+        DoDspEcoKeeperVal(G_dbl1_1_OUT, G_dbl1_2_INN, G_dbl1_3_EXT, G_dbl1_4_HZT, G_dbl2_1_OUT, G_dbl2_2_INN, G_dbl2_3_EXT, G_dbl2_4_HZT)
         DoDspEcoPowerMeter1Val(G_dblSEKISAN1, G_dblSHUNJI1, G_dblLOADON1, G_dblLOADOF1)
         DoDspEcoPowerMeter2Val(G_dblSEKISAN2, G_dblSHUNJI2, G_dblLOADON2, G_dblLOADOF2)
     End Sub
@@ -325,12 +325,12 @@ Public Class frmMain
 
     Private Sub btnRcvStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRcvStart.Click
         txtPortNo2.Text = txtPortNo2.Text.Trim
-        G_ListenPortNo1 = Val(txtPortNo2.Text)
+        Loc_ListenPortNo1 = Val(txtPortNo2.Text)
 
         Loc_SimMode = chkEcoKeeperSIMMode.Checked
 
         ' Val gives 0 for blank or non-numeric text, which is rejected here.
-        If G_ListenPortNo1 < 1 Then
+        If Loc_ListenPortNo1 < 1 Then
             MsgBox("正しいポート番号を指定してください。", MsgBoxStyle.Critical, Me.Text)
             Exit Sub
         End If
@@ -343,7 +343,7 @@ Public Class frmMain
         Else
             ' tmrListen polls the received-data queue every 100 ms.
             Try
-                KSPUDP_RecvAsync(G_ListenPortNo1)
+                KSPUDP_RecvAsync(Loc_ListenPortNo1)
 
                 tmrListen.Interval = 100
                 tmrListen.Start()
@@ -470,21 +470,21 @@ Public Class frmMain
                 ' True.
                 If Not (Loc_objTcpListener1.Pending) Then
                     '//EVENTがない->Exit
-                    If Loc_TcpListenConnnectFlag1 = 0 Then
+                    If Loc_TcpListenConnectFlag1 = 0 Then
                         Exit Sub
                     End If
                 Else
                     '存在した場合
-                    If Loc_TcpListenConnnectFlag1 = 1 Then
+                    If Loc_TcpListenConnectFlag1 = 1 Then
                         Call TCPListenClient_Close1()
                     End If
                     '発生しているイベントを受け取る
                     Loc_objTcpListenClient1 = Loc_objTcpListener1.AcceptTcpClient()
-                    Loc_TcpListenConnnectFlag1 = 1
+                    Loc_TcpListenConnectFlag1 = 1
                 End If
 
                 '# Event -> Event
-                If Loc_TcpListenConnnectFlag1 = 1 Then
+                If Loc_TcpListenConnectFlag1 = 1 Then
                     If txtEventListen.Text = "" Then
                         txtEventListen.Text = C_EVENT1
                     End If
@@ -583,14 +583,14 @@ Public Class frmMain
     Private Sub tmrAuto_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrAuto.Tick
         Loc_SystemCount = Loc_SystemCount + 1
         ' tmrAuto ticks every 100 ms, and Loc_ClientInterval counts ticks: interval seconds ×
-        ' C_MINRCVLEN (10). With the default "3", a send fires every 30 ticks, about 3 s.
+        ' C_AUTOTICKS_PER_SEC (10). With the default "3", a send fires every 30 ticks, about 3 s.
         ' Loc_ClientInterval starts at 0, so the first tick sends at once. A changed interval
         ' takes effect only after the next send.
         If Loc_SystemCount < Loc_ClientInterval Then
             Exit Sub
         End If
         Loc_SystemCount = 0
-        Loc_ClientInterval = CInt(Val(txtINTERVAL.Text)) * C_MINRCVLEN
+        Loc_ClientInterval = CInt(Val(txtINTERVAL.Text)) * C_AUTOTICKS_PER_SEC
         If txtEventAuto.Text <> C_TCP_EVENT Then
             txtEventAuto.Text = C_TCP_EVENT
         End If
@@ -663,7 +663,7 @@ Public Class frmMain
     Private Sub TCPListen_Open1()
         '//サーバー起動
         Try
-            Loc_objTcpListener1 = New System.Net.Sockets.TcpListener(System.Net.IPAddress.Any, G_ListenPortNo1)
+            Loc_objTcpListener1 = New System.Net.Sockets.TcpListener(System.Net.IPAddress.Any, Loc_ListenPortNo1)
             Loc_objTcpListener1.Start()
             Loc_objTcpListenClient1 = Nothing
             Loc_TcpListenerOpenFlag1 = 1
@@ -681,7 +681,7 @@ Public Class frmMain
     '------------------------------------------------------------------------
     Private Sub TCPListen_Close1()
         '//クライアントが接続している場合、切断
-        If Loc_TcpListenConnnectFlag1 = 1 Then
+        If Loc_TcpListenConnectFlag1 = 1 Then
             Try
                 Loc_objTcpListenClient1.Close()
                 Loc_objTcpListenClient1 = Nothing
@@ -689,7 +689,7 @@ Public Class frmMain
             Catch ex As Exception
 
             End Try
-            Loc_TcpListenConnnectFlag1 = 0
+            Loc_TcpListenConnectFlag1 = 0
         End If
 
         If Loc_TcpListenerOpenFlag1 <> 0 Then
@@ -714,7 +714,7 @@ Public Class frmMain
         Catch ex As Exception
 
         End Try
-        Loc_TcpListenConnnectFlag1 = 0
+        Loc_TcpListenConnectFlag1 = 0
     End Sub
 #End Region
 
