@@ -106,10 +106,9 @@ Module ModEcoKeeperSIM
         Dim intLen As Integer
         intLen = sHex.Length \ 2
         Dim aByteData1 As Byte
-        Dim intProtocolPhase As Integer
         For intLoop = 1 To intLen
             aByteData1 = CType(Val("&H" & sHex.Substring((intLoop - 1) * 2, 2)), Byte)
-            intProtocolPhase = DoProtocol_Rcv1ProcSIM(aByteData1)
+            DoProtocol_Rcv1ProcSIM(aByteData1)
         Next
         ' The reply is built from whatever Omron.G_Rcv holds, whether or not a CR was seen. The CR
         ' itself is never stored.
@@ -222,12 +221,10 @@ Module ModEcoKeeperSIM
         Dim nExt2 As Integer
         Dim nExt3 As Integer
 
-        Dim sToday As String = KSPToday2()
         Dim sHHNNSS As String = KSPTime()
         dblHour = Val(sHHNNSS.Substring(0, 2))
 
-        ' C_Protocol_Phase_WAITCR is used here only as the offset 10.
-        nExt1 = C_Protocol_Phase_WAITCR
+        nExt1 = 10
         G_dbl1_1_OUT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.1
         G_dbl1_2_INN = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.2
         G_dbl1_3_EXT = nExt1 + Val(sHHNNSS.Substring(0, 2)) + 0.3
@@ -240,16 +237,16 @@ Module ModEcoKeeperSIM
         G_dbl2_4_HZT = nExt2 + Val(sHHNNSS.Substring(0, 2)) + 0.4
 
         nExt3 = 1
-        G_dblSEKISAN1 = dblHour * 10 + (CType(nExt3, Double) / 10)
-        G_dblSHUNJI1 = dblHour + CType(nExt3, Double) / 10
-        G_dblLOADON1 = dblHour * 100 + 2 + CType(nExt3, Double) / 10
-        G_dblLOADOF1 = dblHour * 100 + 1 + CType(nExt3, Double) / 10
+        G_dblSEKISAN1 = dblHour * 10 + nExt3 / 10
+        G_dblSHUNJI1 = dblHour + nExt3 / 10
+        G_dblLOADON1 = dblHour * 100 + 2 + nExt3 / 10
+        G_dblLOADOF1 = dblHour * 100 + 1 + nExt3 / 10
 
         nExt3 = 2
-        G_dblSEKISAN2 = dblHour * 10 + (CType(nExt3, Double) / 10)
-        G_dblSHUNJI2 = dblHour + CType(nExt3, Double) / 10
-        G_dblLOADON2 = dblHour * 100 + 2 + CType(nExt3, Double) / 10
-        G_dblLOADOF2 = dblHour * 100 + 1 + CType(nExt3, Double) / 10
+        G_dblSEKISAN2 = dblHour * 10 + nExt3 / 10
+        G_dblSHUNJI2 = dblHour + nExt3 / 10
+        G_dblLOADON2 = dblHour * 100 + 2 + nExt3 / 10
+        G_dblLOADOF2 = dblHour * 100 + 1 + nExt3 / 10
 
     End Sub
 
@@ -299,7 +296,6 @@ Module ModEcoKeeperSIM
         dblVal9 = dblVal9 * Loc_dblNrmlz
         dblVal10 = dblVal10 * Loc_dblNrmlz
 
-        Dim nMEMABIT1 As Integer = 0
         ' Registers 800 to 841 are emitted in order, four characters each, so the data part is
         ' always 168 characters. Registers 812 to 829 are "0000".
         For i = 1 To C_REGNUMBR
@@ -402,7 +398,6 @@ Module ModEcoKeeperSIM
     ''' </summary>
     Private Function DoMakeEcoPowerMeterRESPDATA(ByVal intEquiptNo As Integer, _
                                                  ByVal intDataTypeNo As Integer) As String
-        Dim i As Integer
         Dim sr As String = ""
         Dim blnValid As Boolean
         Dim dblVal1 As Double
@@ -413,12 +408,6 @@ Module ModEcoKeeperSIM
         Dim PLCReg2Add As Double
         Dim PLCReg3Add As Double
         Dim sBuf As String
-        Select Case intEquiptNo
-            Case 2
-                i = 2
-            Case Else
-                i = 1
-        End Select
         '«œfŠİf[^VNŠ
         If intDataTypeNo = 1 Then
             ' Only a data type 1 request regenerates readings. Types 2 and 3 start from the values

@@ -136,7 +136,6 @@ Module ModMEWTOCOL
 
         ' Start and length are not used here. The text is fixed, and the BCC is G_MEWTOCOL_BCCANY
         ' as it stands.
-        Dim intE As Integer = intStartRegister + intLenRegister - 1
         Dim scHck As String
         '--------------------------------------------
         Dim scTextWOBCC As String = GC_MEWTOCOL_HEADER _

@@ -415,13 +415,11 @@ Public Class frmMain
 
     '#################################################################################################
     Private Sub tmrOneTime_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrOneTime.Tick
-        Dim planWidth As Integer
         Dim planHeight As Integer
 
         ' Disabled first, so this runs only once.
         tmrOneTime.Enabled = False
 
-        planWidth = System.Windows.Forms.SystemInformation.WorkingArea.Width
         planHeight = System.Windows.Forms.SystemInformation.WorkingArea.Height
 
         Me.Left = 0
@@ -620,7 +618,7 @@ Public Class frmMain
     '//TCPListen関連
     Private Sub TCPListen_Send1(ByVal sMsg As String)
         Try
-            Dim iSndLen As Integer, buffer2() As Byte
+            Dim buffer2() As Byte
             ' Replies go out as Shift-JIS bytes.
             buffer2 = encSjis.GetBytes(sMsg)
 
@@ -787,12 +785,7 @@ Public Class frmMain
                         Loc_bytReceiveBuffer.Length)
                     '//デバッグモードごとに表示
                     Dim sRcvData As String = DoRetHex_ByByte(Loc_bytReceiveBuffer, i)
-
-                    If optDspHex.Checked = True Then
-                        DoDispClient_RcvData(sRcvData)
-                    Else
-                        DoDispClient_RcvData(sRcvData)
-                    End If
+                    DoDispClient_RcvData(sRcvData)
                 Else  '// .DataAvailable = false
                     ' データなし
                     If Loc_objNetStream.ReadTimeout <> 0 Then
@@ -828,7 +821,7 @@ Public Class frmMain
 
     '-----------------------------------------------------------------------------------
     Private Function DoSendTCPClient_Bin_Sub(ByVal buff As String) As Integer
-        Dim SndData() As Byte, iSts As Integer = 0
+        Dim iSts As Integer = 0
         ' A client reported as no longer connected is closed first, so the open step below
         ' reconnects.
         If Loc_TCPClientOpenFlag <> 0 Then
@@ -850,13 +843,7 @@ Public Class frmMain
                 Loc_objNetStream = Loc_objTcpClient.GetStream()
             End If
 
-            SndData = System.Text.Encoding.Default.GetBytes(buff)
-
-            If optDspHex.Checked = True Then
-                DoDispClient_SndData(buff)
-            Else
-                DoDispClient_SndData(buff)
-            End If
+            DoDispClient_SndData(buff)
 
             ' buff is a hex string with two characters per byte, and a trailing odd character is
             ' ignored. Example: "30310D" gives 3 bytes, 0x30 0x31 0x0D. The array has one spare
@@ -941,7 +928,7 @@ Public Class frmMain
     Sub DoDispListen_SndRcvData(ByVal sTitle As String, ByVal sSndRcv As String)
         Dim iLen As Integer = 0
         Dim sDispWork As String = ""
-        Dim s4 As String, s3 As String
+        Dim s4 As String
 
         Try
             If optDspHex.Checked = True Then
@@ -988,7 +975,7 @@ Public Class frmMain
     Sub DoDispClient_SndRcvData(ByVal sTitle As String, ByVal sSndRcv As String)
         Dim iLen As Integer = 0
         Dim sDispWork As String = ""
-        Dim s3 As String, s4 As String
+        Dim s4 As String
 
         Try
             If optDspHex.Checked = True Then
