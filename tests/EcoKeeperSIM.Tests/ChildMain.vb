@@ -2,7 +2,7 @@ Imports System.Collections.Concurrent
 Imports EcoKeeperSIM.My
 
 ''' <summary>
-''' Runs the whole program in a process of its own, for the jobs that start, restart or end it.
+''' Runs the whole program in a process of its own, for the tests that start, restart or end it.
 ''' The first argument is the program's own ("UDP" or anything else); then what a user does once
 ''' signed in: "name=text" types into a box (1 or 0 ticks a check box), "name" clicks a button;
 ''' "cancel" answers the ID/password dialog with 終了 instead. Prints READY when done, then each new

@@ -1,10 +1,10 @@
 Imports System.IO
 
-''' <summary>The jobs that start the program with an argument, or end it, each in its own process.</summary>
+''' <summary>What starts the program with an argument, or ends it, each in its own process.</summary>
 Public Class ProcessTests
 
     <Fact>
-    Public Sub Job02_StartWithUdpSendsOverUdp()
+    Public Sub StartWithUdpSendsOverUdp()
         Using u As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
             Dim intPort As Integer = DirectCast(u.Client.LocalEndPoint, IPEndPoint).Port
             ' A blank port fails first; the program goes on and the next send arrives.
@@ -17,14 +17,14 @@ Public Class ProcessTests
     End Sub
 
     <Fact>
-    Public Sub Job03_CancelAtSignInClosesTheProgram()
+    Public Sub CancelAtSignInClosesTheProgram()
         Using c As New Child("TCP", "cancel")
             Assert.True(c.Process.WaitForExit(20000))
         End Using
     End Sub
 
     <Fact>
-    Public Sub Job06_NoAnswerWithSimModeOff()
+    Public Sub NoAnswerWithSimModeOff()
         Dim intPort As Integer = FreePort()
         Using c As New Child("TCP", "chkEcoKeeperSIMMode=0", "txtPortNo2=" & intPort, "btnRcvStart")
             c.WaitFor("READY")
@@ -39,7 +39,7 @@ Public Class ProcessTests
     End Sub
 
     <Fact>
-    Public Sub Job09_UdpListenShowsEachDatagram()
+    Public Sub UdpListenShowsEachDatagram()
         ' A port another program holds shows its error and the program goes on.
         Using busy As New UdpClient With {.ExclusiveAddressUse = True}
             busy.Client.Bind(New IPEndPoint(IPAddress.Any, 0))
@@ -60,7 +60,7 @@ Public Class ProcessTests
     End Sub
 
     <Fact>
-    Public Sub Job14_EndSavesHostAndPort()
+    Public Sub EndSavesHostAndPort()
         Dim sPort As String = FreePort().ToString
         Using c As New Child("TCP", "txtRemoteHost=127.0.0.1", "txtPortNo=" & sPort, "btnEnd")
             Assert.True(c.Process.WaitForExit(20000))
@@ -70,7 +70,7 @@ Public Class ProcessTests
     End Sub
 
     <Fact>
-    Public Sub Job15_ListLinesAndErrorsGoToTheLogs()
+    Public Sub ListLinesAndErrorsGoToTheLogs()
         Dim busy As New TcpListener(IPAddress.Any, 0)
         busy.Start()
         Dim intPort As Integer = DirectCast(busy.LocalEndpoint, IPEndPoint).Port

@@ -1,4 +1,4 @@
-''' <summary>The rules the jobs rest on, through the same signed-in frmMain and its listener.</summary>
+''' <summary>The rules the answers and sends rest on, through the same signed-in frmMain and its listener.</summary>
 Public Class RuleTests
 
     <Fact>

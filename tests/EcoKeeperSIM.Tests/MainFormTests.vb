@@ -1,11 +1,11 @@
-''' <summary>One test a job, on the signed-in default frmMain as the program joins it.</summary>
-Public Class JobTests
+''' <summary>What a user does on the signed-in default frmMain, as the program joins it.</summary>
+Public Class MainFormTests
 
     Private Const C_RD100 As String = "%01#RDD0010000109**" & vbCr
     Private Const C_ECOKEEPER As String = "@00FA0040000000010100*" & vbCr
 
     <Fact>
-    Public Sub Job01_StartShowsGeneratedValuesThenAsksForSignIn()
+    Public Sub StartShowsGeneratedValuesThenAsksForSignIn()
         OnUi(Sub()
                  SignedIn()
                  Dim h As Integer = CInt(StartScreen("hour"))
@@ -21,7 +21,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_SignInNeedsIdAndPasswordThatMatch()
+    Public Sub SignInNeedsIdAndPasswordThatMatch()
         OnUi(Sub()
                  SignedIn()
                  Dim d As New FrmIDPASS
@@ -44,7 +44,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_ListensOnTcpOneClientAtATime()
+    Public Sub ListensOnTcpOneClientAtATime()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  ListenPort()
@@ -61,7 +61,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_EcoKeeperFrameGetsItsRegisters()
+    Public Sub EcoKeeperFrameGetsItsRegisters()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  f.optAUTOVAL.Checked = True
@@ -75,7 +75,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_PowerMeterReadGetsDataAndBcc()
+    Public Sub PowerMeterReadGetsDataAndBcc()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  f.optAUTOVAL.Checked = True
@@ -87,7 +87,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_FixedValuesGoIntoTheAnswers()
+    Public Sub FixedValuesGoIntoTheAnswers()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  f.optKOTEI.Checked = True
@@ -106,7 +106,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_HexOrAsciiInBothLists()
+    Public Sub HexOrAsciiInBothLists()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  Dim srv As TcpListener = ClientServer()
@@ -126,7 +126,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_SendGoesOutAsBytesAndTheReplyIsShown()
+    Public Sub SendGoesOutAsBytesAndTheReplyIsShown()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  Dim srv As TcpListener = ClientServer()
@@ -141,7 +141,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_EnterSendsTheTextOverANewConnection()
+    Public Sub EnterSendsTheTextOverANewConnection()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  Dim enter As Action = Sub() GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
@@ -165,7 +165,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_DisConClosesTheClient()
+    Public Sub DisConClosesTheClient()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  Dim srv As TcpListener = ClientServer()
@@ -182,7 +182,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_AutoSendsEveryIntervalAndLocksTheTarget()
+    Public Sub AutoSendsEveryIntervalAndLocksTheTarget()
         OnUi(Sub()
                  Dim f As frmMain = SignedIn()
                  Dim srv As TcpListener = ClientServer()
