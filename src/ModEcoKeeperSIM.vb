@@ -284,7 +284,7 @@ Module ModEcoKeeperSIM
         dblVal8 = G_dbl2_2_INN
         dblVal9 = G_dbl2_3_EXT
         dblVal10 = G_dbl2_4_HZT
-        Dim blnValid As Boolean = frmMain.DoRetEcoKeeperVal(dblVal3, dblVal4, dblVal5, dblVal6, dblVal7, dblVal8, dblVal9, dblVal10)
+        frmMain.DoRetEcoKeeperVal(dblVal3, dblVal4, dblVal5, dblVal6, dblVal7, dblVal8, dblVal9, dblVal10)
         '100-350
         dblVal3 = dblVal3 * Loc_dblNrmlz
         dblVal4 = dblVal4 * Loc_dblNrmlz
@@ -399,7 +399,6 @@ Module ModEcoKeeperSIM
     Private Function DoMakeEcoPowerMeterRESPDATA(ByVal intEquiptNo As Integer, _
                                                  ByVal intDataTypeNo As Integer) As String
         Dim sr As String = ""
-        Dim blnValid As Boolean
         Dim dblVal1 As Double
         Dim dblVal2 As Double
         Dim dblVal3 As Double
@@ -424,7 +423,7 @@ Module ModEcoKeeperSIM
             PLCReg1Add = 11
             PLCReg2Add = 21
             PLCReg3Add = 31
-            blnValid = frmMain.DoRetEcoPowerMeter1Val(dblVal1, dblVal2, dblVal3, dblVal4)
+            frmMain.DoRetEcoPowerMeter1Val(dblVal1, dblVal2, dblVal3, dblVal4)
         Else
             dblVal1 = G_dblSEKISAN2
             dblVal2 = G_dblSHUNJI2
@@ -433,7 +432,7 @@ Module ModEcoKeeperSIM
             PLCReg1Add = 12
             PLCReg2Add = 22
             PLCReg3Add = 32
-            blnValid = frmMain.DoRetEcoPowerMeter2Val(dblVal1, dblVal2, dblVal3, dblVal4)
+            frmMain.DoRetEcoPowerMeter2Val(dblVal1, dblVal2, dblVal3, dblVal4)
 
         End If
         ' The first two values are scaled by 100 and the loads by 10, so 140.1 becomes 14010.

@@ -356,7 +356,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
-        Dim sSndData As String, iPORT As Integer, iSts As Integer
+        Dim sSndData As String, iPORT As Integer
 
         ' Disabled for the whole send, so timer events processed by DoEvents cannot start another
         ' send.
@@ -364,7 +364,7 @@ Public Class frmMain
         sSndData = txtMessage.Text
 
         If G_TCP_UDP = 0 Then
-            iSts = DoSendTCP1_Bin(sSndData)
+            DoSendTCP1_Bin(sSndData)
         Else
             iPORT = Val(txtPortNo.Text.Trim)
             Try
